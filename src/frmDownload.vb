@@ -52,7 +52,7 @@ Public Class frmDownload
 
     End Function
 
-    Private Sub CancelClickEvent(ByVal sender As frmCancel, ByVal e As System.EventArgs)
+    Private Sub CancelClickEvent(ByVal sender As frmCancel, ByVal e As System.EventArgs) Handles mCancelReceive.CanselClicked
 
         CanselSend = True
 
@@ -210,6 +210,7 @@ Public Class frmDownload
         Dim buf As String
         Dim sr As IO.StreamReader = Nothing
 
+        CanselSend = False
         MyLeftMsg("")
         MyRightMsg("")
 
