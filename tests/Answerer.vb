@@ -3,8 +3,9 @@
 
 ''' <summary>
 ''' Answers the program's windows as a user would: a timer hands each form that opens to the test's
-''' answer once, and records it in Seen (a message box as its text). A failing answer closes its
-''' form, so that nothing is left waiting; the error is thrown when the answerer is disposed.
+''' answer once, and records it in Seen (a message box as its text, which Mono keeps in its field
+''' msgbox_text). A failing answer closes its form, so that nothing is left waiting; the error is
+''' thrown when the answerer is disposed.
 ''' </summary>
 Friend Class Answerer
     Implements IDisposable
