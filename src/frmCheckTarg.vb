@@ -31,8 +31,11 @@ Public Class frmCheckTarg
         Me.DialogResult = DialogResult.No
 
         Dim msg As String = ""
+        ' Text that is not a number leaves usbID 0, which no instrument has, so the open fails.
+        Dim usbID As Integer
+        Integer.TryParse(Me.cbxUSBid.Text, usbID)
         chkResult = CHKRES.CANNOT_CHECK
-        If CheckIsTarget(CInt(Me.cbxUSBid.Text), chkResult, idStrs) = 0 Then 'success
+        If CheckIsTarget(usbID, chkResult, idStrs) = 0 Then 'success
             Select Case chkResult
                 Case CHKRES.UPPDATE_APPLICABLE
                     Me.btnCancelChk.Enabled = True
@@ -110,9 +113,11 @@ Public Class frmCheckTarg
             If (sts = 0) Then
                 Dim delim() As String
                 ' Fields are zero-based: field 1 is the model, field 3 the firmware version, e.g.
-                ' "x,7351E,y,E00..." gives UPPDATE_APPLICABLE.
+                ' "x,7351E,y,E00..." gives UPPDATE_APPLICABLE. A reply with fewer than four fields
+                ' leaves CANNOT_CHECK.
                 delim = Split(strRcv, ",")
-                If delim(1).Equals("7351E", StringComparison.Ordinal) Then
+                If UBound(delim) < 3 Then
+                ElseIf delim(1).Equals("7351E", StringComparison.Ordinal) Then
                     If delim(3).StartsWith("E00") Then
                         checkRes = CHKRES.UPPDATE_APPLICABLE
                     ElseIf delim(3).StartsWith("E01") Then

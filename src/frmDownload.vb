@@ -183,8 +183,8 @@ Public Class frmDownload
             Thread.Sleep(5)
             If retval = 0 Then
                 prod = Split(zStr, ",")
-                ' Plain And, not AndAlso, so both fields are always evaluated.
-                If prod(1).Equals("7351E", StringComparison.Ordinal) And prod(3).StartsWith("E00") Then
+                ' A reply with fewer than four fields is not the target.
+                If UBound(prod) >= 3 AndAlso (prod(1).Equals("7351E", StringComparison.Ordinal) And prod(3).StartsWith("E00")) Then
                     blnIsTarget = True
                 Else
                     blnIsTarget = False

@@ -6,6 +6,7 @@ Public Class ProgramTests
     Public Sub New()
         Environment.SetEnvironmentVariable("AUSB_ID", Nothing)
         Environment.SetEnvironmentVariable("AUSB_LOG", Nothing)
+        Environment.SetEnvironmentVariable("AUSB_STALL", Nothing)
     End Sub
 
     Private Shared Function Res(name As String) As String
@@ -44,7 +45,9 @@ Public Class ProgramTests
     <InlineData("X,7351E,1,E01.02", "1", DialogResult.No, "MSG_LATEST_VER", vbCrLf & "  E01.02")>
     <InlineData("X,7351E,1,D00.01", "1", DialogResult.No, "MSG_UNMATCH_VER", vbCrLf & "  D00.01")>
     <InlineData("X,7000A,1,E00.10", "1", DialogResult.No, "MSG_NOT_TARG", vbCrLf & "  7000A")>
+    <InlineData("X,7351E", "1", DialogResult.No, "MSG_NOT_TARG", "")>
     <InlineData("X,7351E,1,E00.10", "2", DialogResult.No, "MSG_FAIL_OPEN", vbCrLf & "  USB ID: 2")>
+    <InlineData("X,7351E,1,E00.10", "abc", DialogResult.No, "MSG_FAIL_OPEN", vbCrLf & "  USB ID: 0")>
     <InlineData(Nothing, "1", DialogResult.No, "MSG_NO_USB", "")>
     <InlineData("X,7351E,1,E00.10", Nothing, DialogResult.Cancel, "", "")>
     Public Sub TargetCheck(idn As String, usbID As String, result As DialogResult, message As String, detail As String)
