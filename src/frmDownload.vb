@@ -309,8 +309,8 @@ Public Class frmDownload
 
             Dim remain11 As Byte
             ' Upper nibble of the status before sending, used after the file to see whether the
-            ' target moved on, e.g. ResCode &H31 (49) / 16 = 3.06, which gives 3.
-            remain11 = CByte(ResCode / 16)
+            ' target moved on, e.g. ResCode &H38 (56) \ 16 gives 3.
+            remain11 = CByte(ResCode \ 16)
             Do
 
                 buf = sr.ReadLine()
@@ -358,6 +358,7 @@ Public Class frmDownload
             ' the end-status polling.
             If ausb.ausb_dlwrite(targID, buf) <> 0 Then
                 intRet = 1
+                GoTo PROC_END_SEND
             End If
 
             Application.DoEvents()
@@ -365,8 +366,8 @@ Public Class frmDownload
 
             ' Polls the end status up to five times, 500 ms apart. Low nibble 2 means the target
             ' rejected the image and aborts; 3 means it finished. An upper nibble above the
-            ' pre-send value also counts as done. A later poll overwrites intRet, so a low nibble
-            ' of 0 counts only if no later poll succeeds.
+            ' pre-send value also counts as done. A failed request, or five polls without either,
+            ' ends the send as failed.
             For i2 = 0 To 4 Step 1
                 '*** end command send
                 Dim tmp3 As Short = 2
@@ -375,7 +376,7 @@ Public Class frmDownload
                 remain = ResCode And &HF
 
                 Dim remain2 As Byte
-                remain2 = CByte(ResCode / 16)
+                remain2 = CByte(ResCode \ 16)
                 If intRet = 0 Then
                     If remain = &H2 Then
                         MsgBox("ターゲットがNGを返しました")
@@ -402,6 +403,10 @@ Public Class frmDownload
                 End If
 
             Next
+            If intRet <> 0 Or i2 > 4 Then
+                intRet = 1
+                GoTo PROC_END_SEND
+            End If
 
             sr.Dispose()
 
@@ -512,7 +517,7 @@ PROC_END_IDN:
                 intRet = MyUsb.sendRequest(tmp, targID, ResCode)
                 remain = ResCode And &HF
 
-                remain11 = CByte(ResCode / 16)
+                remain11 = CByte(ResCode \ 16)
                 If intRet = 0 Then
                     If remain = &H2 Then
                         retval = False

@@ -4,7 +4,9 @@
 ''' AUSB_IDN, its reply to *IDN? (unset or empty: no instrument, and the start fails);
 ''' AUSB_ID, its USB ID (1 when unset);
 ''' AUSB_LOG, optional, a file where each line received on the download interface is appended,
-''' and a line END at each empty write.
+''' and a line END at each empty write;
+''' AUSB_STALL, optional, when set the instrument never accepts an image: its status stays at
+''' receiving.
 ''' Every member returns 0 on success.
 ''' </summary>
 Module ausb
@@ -16,12 +18,14 @@ Module ausb
     Private blnDLmode As Boolean
     Private intImages As Integer
     Private bytStatus As Byte
+    Private blnStall As Boolean
 
     Public Function ausb_start() As Integer
         strIDN = Environment.GetEnvironmentVariable("AUSB_IDN")
         Dim strID As String = Environment.GetEnvironmentVariable("AUSB_ID")
         intID = If(String.IsNullOrEmpty(strID), 1, CInt(strID))
         strLog = Environment.GetEnvironmentVariable("AUSB_LOG")
+        blnStall = Not String.IsNullOrEmpty(Environment.GetEnvironmentVariable("AUSB_STALL"))
         Return If(String.IsNullOrEmpty(strIDN), 1, 0)
     End Function
 
@@ -88,11 +92,11 @@ Module ausb
     ''' </summary>
     Public Function ausb_dlwrite(ByVal intHandle As Integer, ByVal strData As String) As Integer
         If Not blnDLmode Then Return 1
-        If strData = "" Then
+        If strData <> "" Then
+            bytStatus = CByte((intImages And &HF) << 4)
+        ElseIf Not blnStall Then
             intImages = intImages + 1
             bytStatus = CByte(((intImages And &HF) << 4) Or 3)
-        Else
-            bytStatus = CByte((intImages And &HF) << 4)
         End If
         If Not String.IsNullOrEmpty(strLog) Then
             IO.File.AppendAllText(strLog, If(strData = "", "END", strData) & Environment.NewLine)

@@ -7,6 +7,7 @@ Public Class DownloadTests
         Environment.SetEnvironmentVariable("AUSB_IDN", "X,7351E,1,E00.10")
         Environment.SetEnvironmentVariable("AUSB_ID", Nothing)
         Environment.SetEnvironmentVariable("AUSB_LOG", log)
+        Environment.SetEnvironmentVariable("AUSB_STALL", Nothing)
     End Sub
 
     ''' <summary>
@@ -94,6 +95,21 @@ Public Class DownloadTests
         Assert.Equal({Update7351.My.Resources.MSG_ABORT, Update7351.My.Resources.MSG_FAILED, Update7351.My.Resources.MSG_TERMINATED},
                      texts.Where(Function(t) t.Length > 0 AndAlso Not t.StartsWith("S")))
         Assert.Equal(AllImages(), Sent())
+    End Sub
+
+    ' An image that the instrument never accepts ends the send as failed, before the next image.
+    <Fact>
+    Public Sub AnImageNeverAcceptedFailsTheDownload()
+        Environment.SetEnvironmentVariable("AUSB_STALL", "1")
+        Dim status As String = ""
+        Dim a = Run(0, DialogResult.OK, Sub(frm)
+                                            frm.btnStart.PerformClick()
+                                            status = frm.ToolStripStatusLabel3.Text
+                                        End Sub)
+
+        Assert.Equal(AllImages().Take(5), Sent())
+        Assert.Equal(Update7351.My.Resources.MSG_FAILED, status)
+        Assert.DoesNotContain("dlgFinish", a.Seen)
     End Sub
 
     ' After Retry, the instrument is no longer seen in download mode (USB ID 2), yet the next
