@@ -104,9 +104,8 @@ Friend Class frmCancel
         '終了予測時間の算出
         '----------
         Dim prog_rate As Double
-        ' The +1 keeps the divisor above zero when Maximum equals Minimum, so the rate stays below
-        ' 100 even at Maximum, e.g. Min 0, Max 99, Value 99 gives 99.
-        prog_rate = (ProgressBar1.Value - ProgressBar1.Minimum) / (ProgressBar1.Maximum - ProgressBar1.Minimum + 1) * 100.0#
+        ' At Maximum the rate is 100, e.g. Min 0, Max 99, Value 99 gives 100.
+        prog_rate = (ProgressBar1.Value - ProgressBar1.Minimum) / (ProgressBar1.Maximum - ProgressBar1.Minimum) * 100.0#
         ' CShort rounds to a whole number, and Str prefixes a space for positive values.
         Percentage.Text = Str(CShort(prog_rate))
 

@@ -658,7 +658,7 @@ PROC_END_EXEC:
     End Sub
 
     ''' <summary>
-    ''' Counts one extra line for the final read that returns Nothing, so a 3-line resource gives 4.
+    ''' Counts the lines of a resource; the final read that returns Nothing is not counted.
     ''' </summary>
     Private Function countFileLine(ByRef fname As String) As Integer
 
@@ -681,7 +681,7 @@ PROC_END_EXEC:
             cnt = cnt + 1
         Loop Until buf Is Nothing
 
-        retval = CInt(cnt)
+        retval = CInt(cnt - 1)
         sr.Dispose()
         Return retval
 
