@@ -48,7 +48,7 @@ Module MyUsb
     ''' <summary>
     ''' A control request on the download interface: 1 enters download mode, 2 reads the status.
     ''' </summary>
-    Public Function sendRequest(ByRef request As Short, ByVal intHandle As Integer, ByRef ResCode As Byte) As Integer
+    Public Function sendRequest(ByVal request As Short, ByVal intHandle As Integer, ByRef ResCode As Byte) As Integer
         Return ausb.ausb_dlrequest(intHandle, request, ResCode)
     End Function
 

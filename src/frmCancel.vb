@@ -118,9 +118,7 @@ Friend Class frmCancel
             ' Remaining seconds scale the elapsed time by the undone share, e.g. 25% done after 60
             ' s gives 75 / 25 * 60 = 180 s.
             _restTime = (100.0 - prog_rate) / prog_rate * p_Sec
-            Dim str_time As String
-            str_time = formatSecToTime(_restTime)
-            costTime_Label.Text = str_time
+            costTime_Label.Text = formatSecToTime(_restTime)
             System.Windows.Forms.Application.DoEvents()
         End If
     End Sub

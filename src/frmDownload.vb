@@ -273,8 +273,7 @@ Public Class frmDownload
 
             '*** start send Dawnload mode request command
             Do
-                Dim tmp As Short = 1
-                intRes = MyUsb.sendRequest(tmp, targID, ResCode)
+                intRes = MyUsb.sendRequest(1, targID, ResCode)
                 If intRes <> 1 Then
                     If ResCode = 1 Then
                         Exit Do
@@ -300,8 +299,7 @@ Public Class frmDownload
             End If
 
             Application.DoEvents()
-            Dim tmp2 As Short = 2
-            intRet = MyUsb.sendRequest(tmp2, targID, ResCode)
+            intRet = MyUsb.sendRequest(2, targID, ResCode)
             If intRet = 1 Then
                 GoTo PROC_END_SEND
             End If
@@ -328,11 +326,7 @@ Public Class frmDownload
                     MyLeftMsg(buf)
 
                     My.Application.DoEvents()
-                    With mCancelReceive
-                        Dim i_temp As Integer = 1
-
-                        .ProgressInc(i_temp)
-                    End With
+                    mCancelReceive.ProgressInc(1)
 
                     ' Cancel is seen only after a line has been written, so at most one more line
                     ' goes out after the click.
@@ -370,8 +364,7 @@ Public Class frmDownload
             ' ends the send as failed.
             For i2 = 0 To 4 Step 1
                 '*** end command send
-                Dim tmp3 As Short = 2
-                intRet = MyUsb.sendRequest(tmp3, targID, ResCode)
+                intRet = MyUsb.sendRequest(2, targID, ResCode)
                 Dim remain As Byte
                 remain = ResCode And &HF
 
@@ -513,8 +506,7 @@ PROC_END_IDN:
 
             If MyUsb.USBopen(True, 1, targID) = 0 Then
 
-                Dim tmp As Short = 2
-                intRet = MyUsb.sendRequest(tmp, targID, ResCode)
+                intRet = MyUsb.sendRequest(2, targID, ResCode)
                 remain = ResCode And &HF
 
                 remain11 = CByte(ResCode \ 16)
