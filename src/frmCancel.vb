@@ -173,8 +173,8 @@ Friend Class frmCancel
     ' Return: None
     '-----------------------------------------------------------------------
     Public Sub SetMaxMin(ByRef min As Integer, ByRef max As Integer)
-        ProgressBar1.Maximum = CSng(max)
-        ProgressBar1.Minimum = CSng(min)
+        ProgressBar1.Maximum = max
+        ProgressBar1.Minimum = min
         ProgressBar1.Value = ProgressBar1.Minimum
         ' The estimate is timed from this call, not from Load.
         myStopWatch = New Stopwatch()

@@ -308,7 +308,7 @@ Public Class frmDownload
             Dim remain11 As Byte
             ' Upper nibble of the status before sending, used after the file to see whether the
             ' target moved on, e.g. ResCode &H38 (56) \ 16 gives 3.
-            remain11 = CByte(ResCode \ 16)
+            remain11 = ResCode \ 16
             Do
 
                 buf = sr.ReadLine()
@@ -369,7 +369,7 @@ Public Class frmDownload
                 remain = ResCode And &HF
 
                 Dim remain2 As Byte
-                remain2 = CByte(ResCode \ 16)
+                remain2 = ResCode \ 16
                 If intRet = 0 Then
                     If remain = &H2 Then
                         MsgBox("ターゲットがNGを返しました")
@@ -509,7 +509,7 @@ PROC_END_IDN:
                 intRet = MyUsb.sendRequest(2, targID, ResCode)
                 remain = ResCode And &HF
 
-                remain11 = CByte(ResCode \ 16)
+                remain11 = ResCode \ 16
                 If intRet = 0 Then
                     If remain = &H2 Then
                         retval = False
@@ -673,7 +673,7 @@ PROC_END_EXEC:
             cnt = cnt + 1
         Loop Until buf Is Nothing
 
-        retval = CInt(cnt - 1)
+        retval = cnt - 1
         sr.Dispose()
         Return retval
 
