@@ -55,7 +55,7 @@ Public Class frmCheckTarg
             ' Appends the field that was read, so the warning shows the model or firmware string
             ' found.
             If idStrs <> "" Then
-                msg = msg & Chr(13) & Chr(10) & "  " & idStrs
+                msg = msg & vbCrLf & "  " & idStrs
             End If
         Else
         End If
@@ -87,15 +87,15 @@ Public Class frmCheckTarg
             Threading.Thread.Sleep(100)
 
             If MyUsb.USBopen(False, intUSBid, hDev) <> 0 Then
-                MsgBox(My.Resources.MSG_FAIL_OPEN + Chr(13) + Chr(10) + _
+                MsgBox(My.Resources.MSG_FAIL_OPEN + vbCrLf + _
                        "  USB ID: " + intUSBid.ToString, MsgBoxStyle.Exclamation)
                 sts = 1
             End If
 
             ' sts gates each later step, so nothing is sent or read after an earlier failure.
             If sts = 0 Then
-                If MyUsb.USBwrite(False, hDev, "*IDN?" + Chr(10)) <> 0 Then
-                    MsgBox(My.Resources.MSG_SEND_ERR + Chr(13) + Chr(10) + _
+                If MyUsb.USBwrite(False, hDev, "*IDN?" + vbLf) <> 0 Then
+                    MsgBox(My.Resources.MSG_SEND_ERR + vbCrLf + _
                            "  command : *IDN?", MsgBoxStyle.Exclamation)
                     sts = 1
                 End If
@@ -104,7 +104,7 @@ Public Class frmCheckTarg
 
             If sts = 0 Then
                 If MyUsb.USBread(hDev, strRcv) <> 0 Then
-                    MsgBox(My.Resources.MSG_RCV_ERR + Chr(13) + Chr(10) + _
+                    MsgBox(My.Resources.MSG_RCV_ERR + vbCrLf + _
                            "  command : *IDN?", MsgBoxStyle.Exclamation)
                     sts = 1
                 End If

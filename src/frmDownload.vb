@@ -168,7 +168,7 @@ Public Class frmDownload
                 retval = 1
             End If
             If retval = 0 Then
-                If MyUsb.USBwrite(False, usbID, "*IDN?" & Chr(10)) <> 0 Then
+                If MyUsb.USBwrite(False, usbID, "*IDN?" & vbLf) <> 0 Then
                     MsgBox(My.Resources.MSG_SEND_ERR & vbCrLf & "  command : *IDN?", MsgBoxStyle.Exclamation)
                     retval = 1
                 End If
@@ -230,7 +230,7 @@ Public Class frmDownload
         If infDL.intDLtargID > 0 Then
             intRes = MyUsb.USBopen(True, infDL.intDLtargID, targID)
             If intRes <> 0 Then
-                MsgBox(My.Resources.MSG_FAIL_OPEN & Chr(13) & Chr(10) & "USB ID: " & infDL.intDLtargID, MsgBoxStyle.Exclamation)
+                MsgBox(My.Resources.MSG_FAIL_OPEN & vbCrLf & "USB ID: " & infDL.intDLtargID, MsgBoxStyle.Exclamation)
                 intRet = 1
                 GoTo PROC_END_SEND
             End If
@@ -293,7 +293,7 @@ Public Class frmDownload
             Loop
 
             If intRes <> 0 Then
-                MsgBox(My.Resources.MSG_DLMODE_ERR & Chr(13) & Chr(10) & "USB control transfer", MsgBoxStyle.Exclamation)
+                MsgBox(My.Resources.MSG_DLMODE_ERR & vbCrLf & "USB control transfer", MsgBoxStyle.Exclamation)
                 intRet = 1
                 GoTo PROC_END_SEND
             End If
@@ -459,13 +459,13 @@ PROC_END_SEND:
         intRes = MyUsb.USBopen(False, infDL.intTargID, targID)
 
         If intRes <> 0 Then
-            MsgBox(My.Resources.MSG_FAIL_OPEN & Chr(13) & Chr(10) & "USB ID: " & infDL.intTargID, MsgBoxStyle.Exclamation)
+            MsgBox(My.Resources.MSG_FAIL_OPEN & vbCrLf & "USB ID: " & infDL.intTargID, MsgBoxStyle.Exclamation)
             intRet = 1
             GoTo PROC_END_IDN
         End If
 
         Thread.Sleep(5)
-        If MyUsb.USBwrite(False, targID, "*IDN?" & Chr(10)) <> 0 Then
+        If MyUsb.USBwrite(False, targID, "*IDN?" & vbLf) <> 0 Then
             MsgBox(My.Resources.MSG_SEND_ERR & vbCrLf & "  command : *IDN?", MsgBoxStyle.Exclamation)
             intRet = 1
             GoTo PROC_END_IDN
