@@ -305,10 +305,10 @@ Public Class frmDownload
             End If
 
 
-            Dim remain11 As Byte
+            Dim highNibbleBefore As Byte
             ' Upper nibble of the status before sending, used after the file to see whether the
             ' target moved on, e.g. ResCode &H38 (56) \ 16 gives 3.
-            remain11 = ResCode \ 16
+            highNibbleBefore = ResCode \ 16
             Do
 
                 buf = sr.ReadLine()
@@ -365,23 +365,23 @@ Public Class frmDownload
             For i2 = 0 To 4 Step 1
                 '*** end command send
                 intRet = MyUsb.sendRequest(2, targID, ResCode)
-                Dim remain As Byte
-                remain = ResCode And &HF
+                Dim lowNibble As Byte
+                lowNibble = ResCode And &HF
 
-                Dim remain2 As Byte
-                remain2 = ResCode \ 16
+                Dim highNibble As Byte
+                highNibble = ResCode \ 16
                 If intRet = 0 Then
-                    If remain = &H2 Then
+                    If lowNibble = &H2 Then
                         MsgBox("ターゲットがNGを返しました")
                         intRet = 1
                         GoTo PROC_END_SEND
-                    ElseIf remain = &H3 Then
+                    ElseIf lowNibble = &H3 Then
                         Exit For
                     End If
-                    If remain11 < remain2 Then
+                    If highNibbleBefore < highNibble Then
                         Exit For
                     Else
-                        If remain = 0 Then
+                        If lowNibble = 0 Then
                             intRet = 1
                         End If
                     End If
@@ -498,7 +498,7 @@ PROC_END_IDN:
         Dim intRet As Integer = 0
         Dim targID As Integer
         Dim ResCode As Byte
-        Dim remain As Byte, remain11 As Byte
+        Dim lowNibble As Byte, highNibble As Byte
 
         If MyUsb.USBstart(True, 3) <> 0 Then
             retval = False
@@ -507,20 +507,20 @@ PROC_END_IDN:
             If MyUsb.USBopen(True, 1, targID) = 0 Then
 
                 intRet = MyUsb.sendRequest(2, targID, ResCode)
-                remain = ResCode And &HF
+                lowNibble = ResCode And &HF
 
-                remain11 = ResCode \ 16
+                highNibble = ResCode \ 16
                 If intRet = 0 Then
-                    If remain = &H2 Then
+                    If lowNibble = &H2 Then
                         retval = False
 
-                    ElseIf remain = &H3 Then
+                    ElseIf lowNibble = &H3 Then
 
                         retval = True
-                    ElseIf remain = 0 Then
+                    ElseIf lowNibble = 0 Then
                         '***  of 7351E download mode response indication in winusb
                         retval = True
-                    ElseIf remain11 >= 0 Then
+                    ElseIf highNibble >= 0 Then
                         retval = True
                     End If
                 End If
